@@ -161,7 +161,7 @@ Public Class Form1
             sw.Write("IF EXIST ""%systemdrive%\Users\%username%\AppData\Local\Microsoft\Windows\Explorer\*.db"" (")
             sw.Write(vbCrLf)
             ' Runs the second extracted script only when .db files survive the delete.
-            sw.Write("Call " & x)
+            sw.Write("Call """ & My.Computer.FileSystem.CurrentDirectory & "\" & x & """")
             sw.Write(vbCrLf & ")" & vbCrLf)
             ' %~f0 is this script's own full path, so the script removes itself as its last step.
             sw.Write("DEL ""%~f0""")
