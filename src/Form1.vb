@@ -61,7 +61,7 @@ Public Class Form1
             Dim chars = "ABCDEFGHIJKLMNOPQRSTUVWXYZ0123456789"
 
             For i As Integer = 1 To 8
-                Dim pos = rng.Next(0, 16)
+                Dim pos = rng.Next(0, chars.Length)
                 sb.Append(chars.Substring(pos, 1))
             Next
         End If
@@ -74,10 +74,11 @@ Public Class Form1
         If PictureBox2.Visible Then
             MessageBox.Show("Please wait untill processing finishes.", "Reload Icons", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             e.Cancel = True
+            Exit Sub
         End If
         Try
             For Each file As String In IO.Directory.GetFiles(My.Computer.FileSystem.CurrentDirectory & "\", "*.bat", SearchOption.TopDirectoryOnly)
-                My.Computer.FileSystem.DeleteFile(file)
+                If System.Text.RegularExpressions.Regex.IsMatch(IO.Path.GetFileName(file), "^[A-Z0-9]{8}\.bat$") Then My.Computer.FileSystem.DeleteFile(file)
             Next
         Catch ex As Exception
         End Try
@@ -85,9 +86,9 @@ Public Class Form1
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
-            ' Removes .bat files left in the current directory by an earlier run.
+            ' Removes the randomly named .bat files (see rand) left in the current directory by an earlier run.
             For Each file As String In IO.Directory.GetFiles(My.Computer.FileSystem.CurrentDirectory & "\", "*.bat", SearchOption.TopDirectoryOnly)
-                My.Computer.FileSystem.DeleteFile(file)
+                If System.Text.RegularExpressions.Regex.IsMatch(IO.Path.GetFileName(file), "^[A-Z0-9]{8}\.bat$") Then My.Computer.FileSystem.DeleteFile(file)
             Next
         Catch ex As Exception
         End Try

@@ -45,14 +45,15 @@ Public Class Form1Tests
     End Function
 
     <Fact>
-    Public Sub StartOpensTheWindowAndDeletesLeftoverBatFiles()
-        File.WriteAllText("left.bat", "")
+    Public Sub StartOpensTheWindowAndDeletesLeftoverBatFilesOnly()
+        File.WriteAllText("AB12CD34.bat", "")
+        File.WriteAllText("build.bat", "")
         Dim leftover As Boolean, background, icon, reload, about As Drawing.Size
         Using timer As New Timer With {.Interval = 100}
             AddHandler timer.Tick,
                 Sub()
                     Dim main = Application.OpenForms.OfType(Of reload_icons_gui.Form1)().Single()
-                    leftover = File.Exists("left.bat")
+                    leftover = File.Exists("AB12CD34.bat")
                     background = main.BackgroundImage.Size
                     icon = main.Icon.Size
                     reload = main.PictureBox1.Image.Size
@@ -63,6 +64,7 @@ Public Class Form1Tests
             reload_icons_gui.My.Application.Run({})
         End Using
         Assert.False(leftover)
+        Assert.True(File.Exists("build.bat"))
         Assert.Equal(New Drawing.Size(143, 103), background)
         Assert.Equal(New Drawing.Size(16, 16), icon)
         Assert.Equal(New Drawing.Size(57, 68), reload)
