@@ -8,8 +8,8 @@ Public Class Form1
     Private winDir As String = Environment.GetEnvironmentVariable("windir")
     Private UserName As String
     Private file As String
-    Private i As String
-    Private x As String
+    Private clearCacheScript As String
+    Private scheduleScript As String
     ''' <summary>
     ''' Writes the first manifest resource whose name contains resourceName, ignoring case, then
     ''' stops. If none matches, nothing is written.
@@ -102,10 +102,10 @@ Public Class Form1
     Private Sub PictureBox1_Click(sender As Object, e As EventArgs) Handles PictureBox1.Click
         ' Both names are set before RunWorkerAsync so DoWork and RunWorkerCompleted use the same
         ' files.
-        i = rand()
-        x = rand()
-        i = i & ".bat"
-        x = x & ".bat"
+        clearCacheScript = rand()
+        scheduleScript = rand()
+        clearCacheScript = clearCacheScript & ".bat"
+        scheduleScript = scheduleScript & ".bat"
         BackgroundWorker1.RunWorkerAsync()
         PictureBox1.Visible = False
         PictureBox2.Visible = True
@@ -127,12 +127,12 @@ Public Class Form1
     Private Sub BackgroundWorker1_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         Try
             SaveToDisk("movefile.exe", My.Computer.FileSystem.CurrentDirectory & "\movefile.exe")
-            SaveToDisk("schedule.bat", My.Computer.FileSystem.CurrentDirectory & "\" & x)
+            SaveToDisk("schedule.bat", My.Computer.FileSystem.CurrentDirectory & "\" & scheduleScript)
         Catch ex As Exception
         End Try
 
         Try
-            Dim sw As New StreamWriter(My.Computer.FileSystem.CurrentDirectory & "\" & i)
+            Dim sw As New StreamWriter(My.Computer.FileSystem.CurrentDirectory & "\" & clearCacheScript)
             sw.Write("cd """ & My.Computer.FileSystem.CurrentDirectory & """")
             sw.Write(vbCrLf)
             sw.Write("ie4uinit.exe -ClearIconCache")
@@ -162,7 +162,7 @@ Public Class Form1
             sw.Write("IF EXIST ""%systemdrive%\Users\%username%\AppData\Local\Microsoft\Windows\Explorer\*.db"" (")
             sw.Write(vbCrLf)
             ' Runs the second extracted script only when .db files survive the delete.
-            sw.Write("Call """ & My.Computer.FileSystem.CurrentDirectory & "\" & x & """")
+            sw.Write("Call """ & My.Computer.FileSystem.CurrentDirectory & "\" & scheduleScript & """")
             sw.Write(vbCrLf & ")" & vbCrLf)
             ' %~f0 is this script's own full path, so the script removes itself as its last step.
             sw.Write("DEL ""%~f0""")
@@ -179,7 +179,7 @@ Public Class Form1
         ' The "runas" verb asks for elevation; if the user declines, Start throws and the catch
         ' below reports it.
         p.Verb = "runas"
-        p.FileName = i
+        p.FileName = clearCacheScript
         p.WindowStyle = ProcessWindowStyle.Hidden
         Dim m As New Process()
         m.StartInfo = p
@@ -190,7 +190,7 @@ Public Class Form1
             Process.Start(winDir & "\explorer.exe")
             PictureBox2.Visible = False
             PictureBox1.Visible = True
-            If Not (My.Computer.FileSystem.FileExists(My.Computer.FileSystem.CurrentDirectory & "\" & x)) Then
+            If Not (My.Computer.FileSystem.FileExists(My.Computer.FileSystem.CurrentDirectory & "\" & scheduleScript)) Then
                 MessageBox.Show("If you can't see icons changed or partially changed then restart system." & vbCrLf & "Otherwise ignore this message.", "Reload Icons", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
         Catch ex As Exception
