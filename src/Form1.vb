@@ -4,7 +4,7 @@ Public Class Form1
     Dim major As Integer = Environment.OSVersion.Version.Major
     Dim minor As Integer = Environment.OSVersion.Version.Minor
     Private rneed As Integer
-    Private SystemDir As String = Environment.GetEnvironmentVariable("SystemDrive")
+    Private SystemDrive As String = Environment.GetEnvironmentVariable("SystemDrive")
     Private winDir As String = Environment.GetEnvironmentVariable("windir")
     Private UserName As String
     Private file As String
