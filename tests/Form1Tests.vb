@@ -112,7 +112,7 @@ Public Class Form1Tests
         Dim busy = form.PictureBox2.Visible AndAlso Not form.PictureBox1.Visible
         Dim extracted = File.Exists("movefile.exe")
         Dim bats = Directory.GetFiles(folder, "*.bat")
-        Dim x = bats.FirstOrDefault(Function(f) File.ReadAllText(f) = reload_icons_gui.My.Resources.schedule)
+        Dim scheduleScript = bats.FirstOrDefault(Function(f) File.ReadAllText(f) = reload_icons_gui.My.Resources.schedule)
 
         ' Here the elevated start is refused; the program says so, cleans up and exits.
         Dim box = BoxShownBy(
@@ -124,8 +124,8 @@ Public Class Form1Tests
         Assert.True(busy)
         Assert.True(extracted)
         Assert.Equal(2, bats.Length)
-        Assert.NotNull(x)
-        Assert.Contains("Call """ & folder & "\" & Path.GetFileName(x) & """", script)
+        Assert.NotNull(scheduleScript)
+        Assert.Contains("Call """ & folder & "\" & Path.GetFileName(scheduleScript) & """", script)
         Assert.Equal("Error: Administrator privilege denied.", box)
         Assert.Empty(Directory.GetFiles(folder))
     End Sub
